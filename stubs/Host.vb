@@ -93,11 +93,13 @@ Friend Class HostWindow
         showing = False
     End Sub
 
-    ''' <summary>A number is written as a Double, anything else as text.</summary>
+    ''' <summary>A number is written as a Double, anything else, or anything typed into a
+    ''' text-formatted ("@") cell, as text.</summary>
     Private Sub CellEdited(sender As Object, e As DataGridViewCellEventArgs)
         If showing OrElse app.ActiveSheet Is Nothing Then Return
         Dim text = Convert.ToString(grid(e.ColumnIndex, e.RowIndex).Value), number As Double
-        app.ActiveSheet.Cells(e.RowIndex + 1, e.ColumnIndex + 1) = If(Double.TryParse(text, number), CObj(number), text)
+        Dim asText = app.ActiveSheet.Sheet.Cell(e.RowIndex + 1, e.ColumnIndex + 1).Style.NumberFormat.Format = "@"
+        app.ActiveSheet.Cells(e.RowIndex + 1, e.ColumnIndex + 1) = If(Not asText AndAlso Double.TryParse(text, number), CObj(number), text)
     End Sub
 
     Private Sub CellsSelected(sender As Object, e As EventArgs)
