@@ -235,8 +235,6 @@ Public Class Form1
     ''' key is Boolean, so 0 turns the settings off and 1 turns them on.
     ''' </summary>
     Sub GetApp(key As Boolean)
-        Dim Xls As Microsoft.Office.Interop.Excel.Application
-        Xls = New Microsoft.Office.Interop.Excel.Application()
         With Connect.applicationObject
             .ScreenUpdating = key
             .DisplayAlerts = key
@@ -451,8 +449,8 @@ Public Class Form1
         For i As Long = 5 To UBound(arr, 1)
             With copyrange
                 ' Mapping: B to number (label in D4), C to addressee and account name, D to
-                ' account number, E to currency, F to account type, G to deposit balance, J to
-                ' loan balance.
+                ' account number, E to currency, F to account type, G to deposit balance, H to
+                ' loan account number, I to loan currency, J to loan balance.
                 .Range("e4").Value = arr(i, 2)
                 .Range("b5").Value = arr(i, 3)
                 .Range("b17").Value = arr(i, 3)
@@ -462,8 +460,8 @@ Public Class Form1
                 .Range("f17").Value = arr(i, 7)
                 .Range("f23").Value = arr(i, 10)
                 .Range("B23").Value = .Range("b17").Value
-                .Range("C23").Value = .Range("c17").Value
-                .Range("d23").Value = .Range("d17").Value
+                .Range("C23").Value = arr(i, 8)
+                .Range("d23").Value = arr(i, 9)
                 ' Copy with a destination pastes directly and does not use the clipboard.
                 .Copy(sh1.Range("a" & j))
 

@@ -160,6 +160,7 @@ Public Class Form2
         End With
         DZ()
         CL()
+        Connect.applicationObject.DisplayAlerts = True
     End Sub
 
     ''' <summary>

@@ -103,8 +103,9 @@ Public Class Form7
                     Dim SQL As String
 
 
-                    ' Doubling quotes keeps a value like O'Neil inside the literal as 'O''Neil'.
-                    SQL = "SELECT * FROM [" & SHEETNAME & "$] " & "WHERE " & EE & " ='" & Replace(FILTERNAME, "'", "''") & "' "
+                    ' Doubling quotes keeps a value like O'Neil inside the literal as 'O''Neil'; & ''
+                    ' compares the column as text, so a listed number or date matches too.
+                    SQL = "SELECT * FROM [" & SHEETNAME & "$] " & "WHERE " & EE & " & '' ='" & Replace(FILTERNAME, "'", "''") & "' "
                     RS.Open(SQL, CONN, 1, 1)
 
                     Workbook.Worksheets(SHEETNAME).Rows(1 & ":" & 6).COPY
@@ -113,11 +114,12 @@ Public Class Form7
                     worksheet.Range("A7").CopyFromRecordset(CONN.Execute(SQL))
                     CONN.Close()
                     CONN = Nothing
-                    Connect.applicationObject.ActiveWorkbook.SaveAs(Filepath & "\" & FILTERNAME)
-                    Connect.applicationObject.Workbooks(FILTERNAME).Close(True)
+                    Connect.applicationObject.ActiveWorkbook.SaveAs(Filepath & "\" & String.Join("_", FILTERNAME.Split(IO.Path.GetInvalidFileNameChars())))
+                    workb.Close(True)
 
                 End If
             Next
+            Connect.applicationObject.DisplayAlerts = True
 
         End If
     End Sub

@@ -28,14 +28,15 @@ Namespace ADODB
 
     <ProgId("ADODB.Recordset")>
     Public Class Recordset
-        Private Shared ReadOnly Query As New Regex("^\s*SELECT\s+(DISTINCT\s+)?(\*|\w+)\s+FROM\s+\[(.+)\$\]\s*(WHERE\s+(\w+)\s*=\s*'((?:[^']|'')*)')?\s*$", RegexOptions.IgnoreCase)
+        Private Shared ReadOnly Query As New Regex("^\s*SELECT\s+(DISTINCT\s+)?(\*|\w+)\s+FROM\s+\[(.+)\$\]\s*(WHERE\s+(\w+)(\s*&\s*'')?\s*=\s*'((?:[^']|'')*)')?\s*$", RegexOptions.IgnoreCase)
         Private columns As List(Of String)
         Private rows As List(Of Object())
         Private position As Integer
 
-        ''' <summary>SELECT [DISTINCT] column or * FROM [Sheet$] [WHERE column = 'text'], as ACE reads
-        ''' the sheet with HDR=YES: the used range's first row names the columns (F&lt;n&gt; for a blank
-        ''' heading), an empty cell is DBNull, text compares without case, DISTINCT sorts empty first.</summary>
+        ''' <summary>SELECT [DISTINCT] column or * FROM [Sheet$] [WHERE column [&amp; ''] = 'text'], as ACE
+        ''' reads the sheet with HDR=YES: the used range's first row names the columns (F&lt;n&gt; for a blank
+        ''' heading), an empty cell is DBNull, text compares without case, a number or date compared with
+        ''' text is a type mismatch unless &amp; '' turns it into text, DISTINCT sorts empty first.</summary>
         Public Sub Open(Source As Object, ActiveConnection As Object, Optional CursorType As Object = Nothing, Optional LockType As Object = Nothing)
             Dim sql = Query.Match(CStr(Source))
             If Not sql.Success Then Throw New NotSupportedException(CStr(Source))
@@ -49,8 +50,11 @@ Namespace ADODB
                              End Function
                 Dim data = Enumerable.Range(2, used.RowCount() - 1).Select(Function(r) Enumerable.Range(1, names.Count).Select(Function(c) If(Excel.Range.Read(used.Cell(r, c)), DBNull.Value)).ToArray())
                 If sql.Groups(4).Success Then
-                    Dim filter = column(sql.Groups(5).Value), text = sql.Groups(6).Value.Replace("''", "'")
-                    data = data.Where(Function(row) String.Equals(Convert.ToString(row(filter)), text, StringComparison.CurrentCultureIgnoreCase))
+                    Dim filter = column(sql.Groups(5).Value), text = sql.Groups(7).Value.Replace("''", "'")
+                    data = data.Where(Function(row)
+                                          If Not sql.Groups(6).Success AndAlso Not TypeOf row(filter) Is String AndAlso Not TypeOf row(filter) Is DBNull Then Throw New InvalidOperationException("Data type mismatch in criteria expression.")
+                                          Return String.Equals(If(TypeOf row(filter) Is DBNull, "", CStr(row(filter))), text, StringComparison.CurrentCultureIgnoreCase)
+                                      End Function)
                 End If
                 columns = names
                 If sql.Groups(2).Value <> "*" Then

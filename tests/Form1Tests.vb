@@ -67,12 +67,12 @@ Public Class Form1Tests
     Public Sub BankLettersOnePerRow()
         Dim book = Statistics()
         Session.Type(book.Worksheets("银行询证函统计表"),
-                     {1, "Y-001", "乙银行账户", "6222020200012345678", "人民币", "基本户", 5000, Nothing, Nothing, 2000},
+                     {1, "Y-001", "乙银行账户", "6222020200012345678", "人民币", "基本户", 5000, "6333000099998888", "美元", 2000},
                      {2, "Y-002", "丙银行账户", "6222020200087654321", "美元", "一般户", 70})
         Session.Click(form, "Button4")
         Dim sheet = session.App.ActiveSheet
-        Assert.Equal({"Y-001", "乙银行账户", "乙银行账户", "6222020200012345678", "人民币", "基本户", 5000.0, 2000.0, "乙银行账户"},
-                     {sheet.Range("E4").Value, sheet.Range("B5").Value, sheet.Range("B17").Value, sheet.Range("C17").Value, sheet.Range("D17").Value, sheet.Range("E17").Value, sheet.Range("F17").Value, sheet.Range("F23").Value, sheet.Range("B23").Value})
+        Assert.Equal({"Y-001", "乙银行账户", "乙银行账户", "6222020200012345678", "人民币", "基本户", 5000.0, 2000.0, "乙银行账户", "6333000099998888", "美元"},
+                     {sheet.Range("E4").Value, sheet.Range("B5").Value, sheet.Range("B17").Value, sheet.Range("C17").Value, sheet.Range("D17").Value, sheet.Range("E17").Value, sheet.Range("F17").Value, sheet.Range("F23").Value, sheet.Range("B23").Value, sheet.Range("C23").Value, sheet.Range("D23").Value})
         Assert.Equal({"Y-002", "丙银行账户", "6222020200087654321", "美元", 70.0, Nothing},
                      {sheet.Range("E50").Value, sheet.Range("B51").Value, sheet.Range("C63").Value, sheet.Range("D63").Value, sheet.Range("F63").Value, sheet.Range("F69").Value})
         Assert.Equal("$A$1:$G$92", sheet.PageSetup.PrintArea)

@@ -55,6 +55,7 @@ Public Class Form7Tests
         Session.Click(form, "Button3")
         Assert.Equal({"O'Neil.xlsx", "清单.xlsx", "甲公司.xlsx"}, Directory.GetFiles(folder).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
         Assert.Equal(1, session.App.Workbooks.List.Count)
+        Assert.True(session.App.DisplayAlerts)
         Using book As New XLWorkbook(Path.Combine(folder, "甲公司.xlsx"))
             Dim sheet = book.Worksheet("名单")
             Assert.Equal({"资产清单", "被评估单位：甲", "序号", "金额"}, {sheet.Cell("A1").GetString(), sheet.Cell("A2").GetString(), sheet.Cell("A6").GetString(), sheet.Cell("D6").GetString()})
@@ -65,6 +66,19 @@ Public Class Form7Tests
         End Using
         Using book As New XLWorkbook(Path.Combine(folder, "O'Neil.xlsx"))
             Assert.Equal(400.0, book.Worksheet("名单").Cell("D7").GetDouble())
+        End Using
+    End Sub
+
+    ''' <summary>The amounts in column D are numbers, each listed and split out by its value.</summary>
+    <Fact>
+    Public Sub SplitOnANumberColumn()
+        Dim names = List("甲公司", "乙公司")
+        session.App.ActiveSheet.Range("D8").Select()
+        Session.Click(form, "Button1")
+        Session.Click(form, "Button2")
+        Session.Click(form, "Button3")
+        Using book As New XLWorkbook(Path.Combine(folder, "200.xlsx"))
+            Assert.Equal("乙公司", book.Worksheet("名单").Cell("C7").GetString())
         End Using
     End Sub
 
