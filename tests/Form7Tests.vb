@@ -72,7 +72,7 @@ Public Class Form7Tests
     ''' <summary>The amounts in column D are numbers, each listed and split out by its value.</summary>
     <Fact>
     Public Sub SplitOnANumberColumn()
-        Dim names = List("甲公司", "乙公司")
+        List("甲公司", "乙公司")
         session.App.ActiveSheet.Range("D8").Select()
         Session.Click(form, "Button1")
         Session.Click(form, "Button2")
