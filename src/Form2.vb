@@ -226,15 +226,13 @@ Public Class Form2
         xlSheet = Connect.applicationObject.ActiveSheet
 
         Dim ccols As Long
-        Dim myrange As Range
         '初始化变量用于定位数据
         ccols = 1
         Dim j As Long, z As Long
         For j = 5 To UBound(I, 1)
-            ' myrange points at the same cells as rng. The values below are written into the
-            ' hidden template itself, which keeps the last record's data after the run.
-            myrange = rng
-            With myrange
+            ' The values below are written into the hidden template itself, which keeps the last
+            ' record's data after the run.
+            With rng
                 ' Summary columns 1 to 3 (number, name, model) go to the value cells beside the
                 ' row 5 labels.
                 .Range("C5").Value = I(j, 1)
@@ -451,13 +449,11 @@ Public Class Form2
         xlSheet = Connect.applicationObject.ActiveSheet
 
         Dim ccols As Long
-        Dim myrange As Range
         '初始化变量用于定位数据
         ccols = 1
         Dim j As Long, z As Long
         For j = 5 To UBound(I, 1)
-            myrange = rng
-            With myrange
+            With rng
                 .Range("C5").Value = I(j, 1)
                 .Range("e5").Value = I(j, 2)
                 .Range("G5").Value = I(j, 3)
@@ -716,13 +712,11 @@ Public Class Form2
         xlSheet = Connect.applicationObject.ActiveSheet
 
         Dim ccols As Long
-        Dim myrange As Range
         '初始化变量用于定位数据
         ccols = 1
         Dim j As Long, z As Long
         For j = 5 To UBound(I, 1)
-            myrange = rng
-            With myrange
+            With rng
                 ' Sequence number goes to D5, plate to F5, and name/model to I5.
                 .Range("D5").Value = I(j, 1)
                 .Range("F5").Value = I(j, 2)
