@@ -38,7 +38,7 @@ Public Class Form2
             .Range("A1:A1").Font.Size = 18
             .Range("A1:F4").HorizontalAlignment = XlHAlign.xlHAlignCenter
             .Range("A1:F4").VerticalAlignment = XlVAlign.xlVAlignCenter
-            ' This column order (A to F) is what Button2_Click reads as I(j, 1) to I(j, 6);
+            ' This column order (A to F) is what Button2_Click reads as arr(j, 1) to arr(j, 6);
             ' reordering these headers changes which value lands in which form cell.
             .Cells(4, 1).VALUE = "设备编号"
             .Cells(4, 2) = "设备名称"
@@ -192,7 +192,7 @@ Public Class Form2
         rng = xlWSheet2.Range("A1:G" & st)
         xlWSheet = xlbook.Worksheets("机器设备调查统计表")
 
-        Dim I As Object
+        Dim arr As Object
         With xlWSheet
             Dim lastrow As Long
             ' Walks up from the bottom of column C (规格型号) to its last filled cell. Rows below that
@@ -206,9 +206,9 @@ Public Class Form2
             End If
             ' The range starts at A1, so the array's first index equals the sheet row number. That
             ' is why the loop starts at 5.
-            I = .Range("a1:o" & lastrow).Value
+            arr = .Range("a1:o" & lastrow).Value
         End With
-        '保证I在上面赋值
+        '保证arr在上面赋值
         GetApp(False)
         ' The template is very hidden, so it is shown just long enough to be copied and then
         ' hidden again.
@@ -225,46 +225,46 @@ Public Class Form2
         ' sheet.
         xlSheet = Connect.applicationObject.ActiveSheet
 
-        Dim ccols As Long
+        Dim irow As Long
         '初始化变量用于定位数据
-        ccols = 1
+        irow = 1
         Dim j As Long, z As Long
-        For j = 5 To UBound(I, 1)
+        For j = 5 To UBound(arr, 1)
             ' The values below are written into the hidden template itself, which keeps the last
             ' record's data after the run.
             With rng
                 ' Summary columns 1 to 3 (number, name, model) go to the value cells beside the
                 ' row 5 labels.
-                .Range("C5").Value = I(j, 1)
-                .Range("e5").Value = I(j, 2)
-                .Range("G5").Value = I(j, 3)
-                .Range("C6").Value = I(j, 4)
-                .Range("E6").Value = I(j, 5)
+                .Range("C5").Value = arr(j, 1)
+                .Range("e5").Value = arr(j, 2)
+                .Range("G5").Value = arr(j, 3)
+                .Range("C6").Value = arr(j, 4)
+                .Range("E6").Value = arr(j, 5)
                 ' Column 5 (出厂日期) fills the factory, purchase (G6) and start-up (C7) date cells
                 ' alike.
-                .Range("G6").Value = I(j, 5)
-                .Range("C7").Value = I(j, 5)
-                .Range("E7").Value = I(j, 6)
+                .Range("G6").Value = arr(j, 5)
+                .Range("C7").Value = arr(j, 5)
+                .Range("E7").Value = arr(j, 6)
                 ' Range.Copy carries cells, formats and merges but not row heights, so the loop
                 ' below sets each row height from the template.
-                .Copy(xlSheet.Range("a" & ccols))
+                .Copy(xlSheet.Range("a" & irow))
                 For z = 1 To .Rows.Count
-                    xlSheet.Range("a" & ccols + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
+                    xlSheet.Range("a" & irow + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
                 Next
-                xlSheet.Range("a" & ccols).Resize(.Rows.Count, .Columns.Count).Value = .Value
+                xlSheet.Range("a" & irow).Resize(.Rows.Count, .Columns.Count).Value = .Value
                 ' Each record moves down one block. For example, with st = 29 and three records,
-                ' blocks start at rows 1, 30 and 59, and ccols ends at 88.
-                ccols = ccols + .Rows.Count
+                ' blocks start at rows 1, 30 and 59, and irow ends at 88.
+                irow = irow + .Rows.Count
             End With
         Next
 
         ' This turns the next free row into the last used row (88 becomes 87). The guard keeps the
         ' row at 1 or higher when no block was written.
-        If ccols > 1 Then ccols = ccols - 1
+        If irow > 1 Then irow = irow - 1
         xlSheet.Columns("B:G").ColumnWidth = 13
         xlSheet.Columns("A:A").ColumnWidth = 4
         ' Prints exactly the written blocks; columns A to G match the template width.
-        xlSheet.PageSetup.PrintArea = "a1:g" & ccols
+        xlSheet.PageSetup.PrintArea = "a1:g" & irow
         GetApp(True)
     End Sub
 
@@ -428,16 +428,16 @@ Public Class Form2
         rng = xlWSheet2.Range("A1:G" & st)
         xlWSheet = xlbook.Worksheets("电子设备调查统计表")
 
-        Dim I As Object
+        Dim arr As Object
         With xlWSheet
             Dim lastrow As Long
             lastrow = .Range("C" & .Rows.Count).End(3).Row
             If lastrow < 5 Then
                 Exit Sub
             End If
-            I = .Range("a1:o" & lastrow).Value
+            arr = .Range("a1:o" & lastrow).Value
         End With
-        '保证I在上面赋值
+        '保证arr在上面赋值
         GetApp(False)
         xlWSheet2.Visible = XlSheetVisibility.xlSheetVisible
         xlWSheet2.Copy()
@@ -448,35 +448,35 @@ Public Class Form2
         Dim xlSheet As Worksheet
         xlSheet = Connect.applicationObject.ActiveSheet
 
-        Dim ccols As Long
+        Dim irow As Long
         '初始化变量用于定位数据
-        ccols = 1
+        irow = 1
         Dim j As Long, z As Long
-        For j = 5 To UBound(I, 1)
+        For j = 5 To UBound(arr, 1)
             With rng
-                .Range("C5").Value = I(j, 1)
-                .Range("e5").Value = I(j, 2)
-                .Range("G5").Value = I(j, 3)
+                .Range("C5").Value = arr(j, 1)
+                .Range("e5").Value = arr(j, 2)
+                .Range("G5").Value = arr(j, 3)
                 ' Column 6 (经济寿命年限) goes to G9, and column 4 (manufacturer) goes to C7.
-                .Range("G9").Value = I(j, 6)
-                .Range("C7").Value = I(j, 4)
+                .Range("G9").Value = arr(j, 6)
+                .Range("C7").Value = arr(j, 4)
                 ' Column 5 fills both purchase date cells (C8, C9) and the start-up date (E9).
-                .Range("C8").Value = I(j, 5)
-                .Range("C9").Value = I(j, 5)
-                .Range("E9").Value = I(j, 5)
-                .Copy(xlSheet.Range("a" & ccols))
+                .Range("C8").Value = arr(j, 5)
+                .Range("C9").Value = arr(j, 5)
+                .Range("E9").Value = arr(j, 5)
+                .Copy(xlSheet.Range("a" & irow))
                 For z = 1 To .Rows.Count
-                    xlSheet.Range("a" & ccols + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
+                    xlSheet.Range("a" & irow + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
                 Next
-                xlSheet.Range("a" & ccols).Resize(.Rows.Count, .Columns.Count).Value = .Value
-                ccols = ccols + .Rows.Count
+                xlSheet.Range("a" & irow).Resize(.Rows.Count, .Columns.Count).Value = .Value
+                irow = irow + .Rows.Count
             End With
         Next
 
-        If ccols > 1 Then ccols = ccols - 1
+        If irow > 1 Then irow = irow - 1
         xlSheet.Columns("B:G").ColumnWidth = 13
         xlSheet.Columns("A:A").ColumnWidth = 4
-        xlSheet.PageSetup.PrintArea = "a1:g" & ccols
+        xlSheet.PageSetup.PrintArea = "a1:g" & irow
         GetApp(True)
     End Sub
 
@@ -504,7 +504,7 @@ Public Class Form2
             .Range("A1:A1").Font.Size = 18
             .Range("A1:H4").HorizontalAlignment = XlHAlign.xlHAlignCenter
             .Range("A1:H4").VerticalAlignment = XlVAlign.xlVAlignCenter
-            ' Button6_Click reads these eight columns as I(j, 1) to I(j, 8) in this order.
+            ' Button6_Click reads these eight columns as arr(j, 1) to arr(j, 8) in this order.
             .Cells(4, 1).VALUE = "序号"
             .Cells(4, 2) = "牌照号"
             .Cells(4, 3) = "名称及型号"
@@ -689,7 +689,7 @@ Public Class Form2
         rng = xlWSheet2.Range("A1:J" & st)
         xlWSheet = xlbook.Worksheets("车辆调查统计表")
 
-        Dim I As Object
+        Dim arr As Object
         With xlWSheet
             Dim lastrow As Long
             ' Column C here is 名称及型号, so a vehicle row counts only up to the last one with a name
@@ -699,9 +699,9 @@ Public Class Form2
                 Exit Sub
             End If
             ' Reads A to J although only columns 1 to 8 are used.
-            I = .Range("a1:J" & lastrow).Value
+            arr = .Range("a1:J" & lastrow).Value
         End With
-        '保证I在上面赋值
+        '保证arr在上面赋值
         GetApp(False)
         xlWSheet2.Visible = XlSheetVisibility.xlSheetVisible
         xlWSheet2.Copy()
@@ -711,35 +711,35 @@ Public Class Form2
         Dim xlSheet As Worksheet
         xlSheet = Connect.applicationObject.ActiveSheet
 
-        Dim ccols As Long
+        Dim irow As Long
         '初始化变量用于定位数据
-        ccols = 1
+        irow = 1
         Dim j As Long, z As Long
-        For j = 5 To UBound(I, 1)
+        For j = 5 To UBound(arr, 1)
             With rng
                 ' Sequence number goes to D5, plate to F5, and name/model to I5.
-                .Range("D5").Value = I(j, 1)
-                .Range("F5").Value = I(j, 2)
-                .Range("I5").Value = I(j, 3)
+                .Range("D5").Value = arr(j, 1)
+                .Range("F5").Value = arr(j, 2)
+                .Range("I5").Value = arr(j, 3)
                 ' Driven mileage (col 5) goes to I6, rated mileage (col 6) to F6, and factory date
                 ' (col 8) to the purchase/start-up cell I7.
-                .Range("I6").Value = I(j, 5)
-                .Range("F6").Value = I(j, 6)
-                .Range("I7").Value = I(j, 8)
+                .Range("I6").Value = arr(j, 5)
+                .Range("F6").Value = arr(j, 6)
+                .Range("I7").Value = arr(j, 8)
 
-                .Range("D7").Value = I(j, 4)
-                .Range("D6").Value = I(j, 7)
-                .Copy(xlSheet.Range("A" & ccols))
+                .Range("D7").Value = arr(j, 4)
+                .Range("D6").Value = arr(j, 7)
+                .Copy(xlSheet.Range("A" & irow))
                 For z = 1 To .Rows.Count
-                    xlSheet.Range("a" & ccols + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
+                    xlSheet.Range("a" & irow + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
                 Next
-                xlSheet.Range("a" & ccols).Resize(.Rows.Count, .Columns.Count).Value = .Value
-                ccols = ccols + .Rows.Count
+                xlSheet.Range("a" & irow).Resize(.Rows.Count, .Columns.Count).Value = .Value
+                irow = irow + .Rows.Count
             End With
 
         Next
 
-        If ccols > 1 Then ccols = ccols - 1
+        If irow > 1 Then irow = irow - 1
         ' Sets the column widths on the output sheet, replacing those inherited from the copied
         ' template.
         With xlSheet
@@ -755,7 +755,7 @@ Public Class Form2
 
         End With
         ' Print area is A to J through the last written row.
-        xlSheet.PageSetup.PrintArea = "a1:J" & ccols
+        xlSheet.PageSetup.PrintArea = "a1:J" & irow
         GetApp(True)
     End Sub
 
