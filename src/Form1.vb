@@ -141,32 +141,32 @@ Public Class Form1
         Dim letterSheet, tongjib, sh1 As Microsoft.Office.Interop.Excel.Worksheet
         Dim copyrange As Microsoft.Office.Interop.Excel.Range
         Dim arr(,) As Object
-        Dim i As Long, key, ver As Int32
+        Dim i As Long, blockrows, ver As Int32
 
 
         nx = Connect.applicationObject.ActiveWorkbook
         letterSheet = nx.Worksheets("往来款询证函")
         arr = New Object(100, 100) {}
         ' The block height depends on the Excel version. Any version other than 12, 14, 15 or 16
-        ' leaves key at 0, and the address becomes "A1:G0".
+        ' leaves blockrows at 0, and the address becomes "A1:G0".
         ver = Connect.applicationObject.Version
 
         If ver = 16 Then
-            key = 42
+            blockrows = 42
         End If
         If ver = 15 Then
-            key = 38
+            blockrows = 38
         End If
         If ver = 14 Then
-            key = 37
+            blockrows = 37
         End If
         If ver = 12 Then
-            key = 37
+            blockrows = 37
         End If
 
         ' copyrange starts at A1, so addresses inside it such as .Range("e5") match the sheet's
         ' own addresses.
-        copyrange = letterSheet.Range("A1:G" & key)
+        copyrange = letterSheet.Range("A1:G" & blockrows)
         tongjib = nx.Worksheets("往来款询证函发函统计表")
         With tongjib
             Dim crowid As Long
@@ -224,8 +224,8 @@ Public Class Form1
                 End With
             End If
         Next
-        ' j points one row past the last block. With key 42 and three letters, the blocks start at
-        ' rows 1, 43 and 85, j ends at 127, and the print area ends at 126.
+        ' j points one row past the last block. With blockrows 42 and three letters, the blocks
+        ' start at rows 1, 43 and 85, j ends at 127, and the print area ends at 126.
         j = IIf(j > 1, j - 1, j)
         sh1.PageSetup.PrintArea = "a1:g" & j
         GetApp(1)
@@ -402,27 +402,27 @@ Public Class Form1
         Dim nx As Microsoft.Office.Interop.Excel.Workbook
         Dim yhzg, tongjib, sh1 As Microsoft.Office.Interop.Excel.Worksheet
         Dim copyrange As Microsoft.Office.Interop.Excel.Range
-        Dim arr As Object, key, ver As Integer
+        Dim arr As Object, blockrows, ver As Integer
 
         nx = Connect.applicationObject.ActiveWorkbook
         yhzg = nx.Worksheets("银行款询证函")
-        ' Any version other than 12, 14, 15 or 16 leaves key at 0.
+        ' Any version other than 12, 14, 15 or 16 leaves blockrows at 0.
         ver = Connect.applicationObject.Version
 
         If ver = 16 Then
-            key = 46
+            blockrows = 46
         End If
         If ver = 15 Then
-            key = 40
+            blockrows = 40
         End If
         If ver = 14 Then
-            key = 40
+            blockrows = 40
         End If
         If ver = 12 Then
-            key = 40
+            blockrows = 40
         End If
 
-        copyrange = yhzg.Range("A1:G" & key)
+        copyrange = yhzg.Range("A1:G" & blockrows)
         tongjib = nx.Worksheets("银行询证函统计表")
 
         With tongjib

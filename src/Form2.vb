@@ -173,23 +173,24 @@ Public Class Form2
         Dim xlWSheet2 As Worksheet
         xlbook = Connect.applicationObject.ActiveWorkbook
         xlWSheet2 = xlbook.Worksheets("机器设备调查表")
-        Dim st As Integer
-        ' st is how many template rows make up one form block, chosen by Excel major version. Any
-        ' other version leaves st at 0.
+        Dim blockrows As Integer
+        ' blockrows is how many template rows make up one form block, chosen by Excel major
+        ' version. Any other version leaves blockrows at 0.
         Select Case CInt(Connect.applicationObject.Version)
             Case 16
-                st = 35
+                blockrows = 35
             Case 15
-                st = 29
+                blockrows = 29
             Case 14
-                st = 29
+                blockrows = 29
             Case 12
-                st = 29
+                blockrows = 29
         End Select
 
         Dim rng As Range
-        ' Rows 1 to st of the template form one block; each record pastes exactly this block.
-        rng = xlWSheet2.Range("A1:G" & st)
+        ' Rows 1 to blockrows of the template form one block; each record pastes exactly this
+        ' block.
+        rng = xlWSheet2.Range("A1:G" & blockrows)
         xlWSheet = xlbook.Worksheets("机器设备调查统计表")
 
         Dim arr As Object
@@ -252,8 +253,8 @@ Public Class Form2
                     xlSheet.Range("a" & irow + z - 1).EntireRow.RowHeight = .Range("a" & z).Height
                 Next
                 xlSheet.Range("a" & irow).Resize(.Rows.Count, .Columns.Count).Value = .Value
-                ' Each record moves down one block. For example, with st = 29 and three records,
-                ' blocks start at rows 1, 30 and 59, and irow ends at 88.
+                ' Each record moves down one block. For example, with blockrows = 29 and three
+                ' records, blocks start at rows 1, 30 and 59, and irow ends at 88.
                 irow = irow + .Rows.Count
             End With
         Next
@@ -411,21 +412,21 @@ Public Class Form2
         Dim xlWSheet2 As Worksheet
         xlbook = Connect.applicationObject.ActiveWorkbook
         xlWSheet2 = xlbook.Worksheets("电子设备调查表")
-        Dim st As Integer
+        Dim blockrows As Integer
         ' The block size for this template again depends on the Excel major version.
         Select Case CInt(Connect.applicationObject.Version)
             Case 16
-                st = 32
+                blockrows = 32
             Case 15
-                st = 26
+                blockrows = 26
             Case 14
-                st = 26
+                blockrows = 26
             Case 12
-                st = 26
+                blockrows = 26
         End Select
 
         Dim rng As Range
-        rng = xlWSheet2.Range("A1:G" & st)
+        rng = xlWSheet2.Range("A1:G" & blockrows)
         xlWSheet = xlbook.Worksheets("电子设备调查统计表")
 
         Dim arr As Object
@@ -673,20 +674,20 @@ Public Class Form2
         Dim xlWSheet2 As Worksheet
         xlbook = Connect.applicationObject.ActiveWorkbook
         xlWSheet2 = xlbook.Worksheets("车辆调查表")
-        Dim st As Integer
+        Dim blockrows As Integer
         Select Case CInt(Connect.applicationObject.Version)
             Case 16
-                st = 40
+                blockrows = 40
             Case 15
-                st = 34
+                blockrows = 34
             Case 14
-                st = 34
+                blockrows = 34
             Case 12
-                st = 34
+                blockrows = 34
         End Select
 
         Dim rng As Range
-        rng = xlWSheet2.Range("A1:J" & st)
+        rng = xlWSheet2.Range("A1:J" & blockrows)
         xlWSheet = xlbook.Worksheets("车辆调查统计表")
 
         Dim arr As Object
