@@ -146,7 +146,6 @@ Public Class Form1
 
         nx = Connect.applicationObject.ActiveWorkbook
         letterSheet = nx.Worksheets("往来款询证函")
-        arr = New Object(100, 100) {}
         ' The block height depends on the Excel version. Any version other than 12, 14, 15 or 16
         ' leaves blockrows at 0, and the address becomes "A1:G0".
         ver = Connect.applicationObject.Version
@@ -182,9 +181,9 @@ Public Class Form1
             arr = .Range("a1:m" & crowid).Value
         End With
 
-        ' Screen updating, alerts and events stay off until GetApp(1), so each GetApp(0) needs a
-        ' matching GetApp(1).
-        GetApp(0)
+        ' Screen updating, alerts and events stay off until GetApp(True), so each GetApp(False)
+        ' needs a matching GetApp(True).
+        GetApp(False)
         ' The template is shown only while it is copied, so the sheet in the new workbook is not
         ' hidden. The template is hidden again straight away.
         letterSheet.Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetVisible
@@ -228,11 +227,11 @@ Public Class Form1
         ' start at rows 1, 43 and 85, j ends at 127, and the print area ends at 126.
         j = IIf(j > 1, j - 1, j)
         sh1.PageSetup.PrintArea = "a1:g" & j
-        GetApp(1)
+        GetApp(True)
     End Sub
 
     ''' <summary>
-    ''' key is Boolean, so 0 turns the settings off and 1 turns them on.
+    ''' False turns screen updating, alerts and events off; True turns them back on.
     ''' </summary>
     Sub GetApp(key As Boolean)
         With Connect.applicationObject
@@ -438,7 +437,7 @@ Public Class Form1
             arr = .Range("a1:o" & irowid).Value
         End With
 
-        GetApp(0)
+        GetApp(False)
         yhzg.Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetVisible
         yhzg.Copy()
         yhzg.Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetVeryHidden
@@ -478,7 +477,7 @@ Public Class Form1
             j = j - 1
         End If
         sh1.PageSetup.PrintArea = "a1:g" & j
-        GetApp(1)
+        GetApp(True)
     End Sub
    
     Private Sub Form1_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
