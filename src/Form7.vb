@@ -7,7 +7,7 @@ Public Class Form7
     Public Workbook As Excel.Workbook
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim worksheet1 As Excel.Worksheet = CType(Connect.applicationObject.ActiveSheet, Excel.Worksheet) '指定为表
+        Dim worksheet1 As Excel.Worksheet = Connect.applicationObject.ActiveSheet '指定为表
         Dim Sheetname As String = worksheet1.Name
         Dim Sheetnameso As String = Sheetname & "$"
         Workbook = Connect.applicationObject.ActiveWorkbook
@@ -32,17 +32,12 @@ Public Class Form7
         ' removed from the list below.
         TextBox1.Text = RS.recordcount - 1
         TextBox2.Text = Sheetname
-        Dim M As Excel.Worksheet
-        M = Connect.applicationObject.ActiveSheet
         CheckedListBox1.Items.Clear()
-
-        Dim I As Integer = 2
 
         Do While Not RS.EOF
 
             CheckedListBox1.Items.Add(RS(EE).VALUE)
             RS.MoveNext()
-            I = I + 1
         Loop
         ' Drops the first distinct value, so the list length then equals the count shown in
         ' TextBox1.
@@ -89,7 +84,7 @@ Public Class Form7
                     ' Lets SaveAs overwrite an existing file of the same name without asking.
                     Connect.applicationObject.DisplayAlerts = False
                     Dim workb As Excel.Workbook = Connect.applicationObject.ActiveWorkbook
-                    Dim worksheet As Excel.Worksheet = CType(workb.Worksheets.Add, Excel.Worksheet)
+                    Dim worksheet As Excel.Worksheet = workb.Worksheets.Add
                     worksheet.Name = TextBox2.Text
 
                     FILTERNAME = CheckedListBox1.Items(I)
