@@ -2,7 +2,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Public Class Form7
 
-    Public EE As String
+    Public COLNAME As String
     Public FILE1 As String
     Public Workbook As Excel.Workbook
 
@@ -25,8 +25,8 @@ Public Class Form7
 
         Dim SQL As String
         ' Column 3 becomes F3; Button3 reuses this name in its WHERE clause.
-        EE = "F" & COLNUM
-        SQL = "SELECT DISTINCT " & EE & " FROM [" & Sheetnameso & "]"
+        COLNAME = "F" & COLNUM
+        SQL = "SELECT DISTINCT " & COLNAME & " FROM [" & Sheetnameso & "]"
         RS.Open(SQL, CONN, 1, 1)
         ' The keyset cursor opened above fills RecordCount; one is subtracted for the value
         ' removed from the list below.
@@ -36,7 +36,7 @@ Public Class Form7
 
         Do While Not RS.EOF
 
-            CheckedListBox1.Items.Add(RS(EE).VALUE)
+            CheckedListBox1.Items.Add(RS(COLNAME).VALUE)
             RS.MoveNext()
         Loop
         ' Drops the first distinct value, so the list length then equals the count shown in
@@ -100,7 +100,7 @@ Public Class Form7
 
                     ' Doubling quotes keeps a value like O'Neil inside the literal as 'O''Neil'; & ''
                     ' compares the column as text, so a listed number or date matches too.
-                    SQL = "SELECT * FROM [" & SHEETNAME & "$] " & "WHERE " & EE & " & '' ='" & Replace(FILTERNAME, "'", "''") & "' "
+                    SQL = "SELECT * FROM [" & SHEETNAME & "$] " & "WHERE " & COLNAME & " & '' ='" & Replace(FILTERNAME, "'", "''") & "' "
                     RS.Open(SQL, CONN, 1, 1)
 
                     Workbook.Worksheets(SHEETNAME).Rows(1 & ":" & 6).COPY
